@@ -63,7 +63,8 @@ Public Class SQLServer
     ''' Ejecuta una consulta donde NO se espera el resultado de una XML
     ''' </summary>
     ''' <param name="query">Consulta que se va a ejecutar. Indicar una instrucción válida por el gestor</param>
-    Public Sub Execute(ByVal query As String)
+    ''' <param name="parametros">Valores de los @parámetros de la consulta, si los tiene</param>
+    Public Sub Execute(ByVal query As String, ByVal ParamArray parametros As SqlParameter())
         Try
             ' SqlClient requires commands on a connection with an open local transaction to carry
             ' that transaction, or execution throws InvalidOperationException.
@@ -72,6 +73,8 @@ Public Class SQLServer
             End If
             _cm.CommandType = CommandType.Text
             _cm.CommandText = query
+            _cm.Parameters.Clear()
+            _cm.Parameters.AddRange(parametros)
             _cm.ExecuteNonQuery()
         Catch ex As SqlException
             ' Callers get a plain Exception, not a SqlException; its message ends with the query

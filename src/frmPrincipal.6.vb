@@ -785,18 +785,6 @@ Partial Public Class frmPrincipal
     End Function
 
     ''' <summary>
-    ''' Doubles every single quote so the text stays inside one SQL string literal; for example,
-    ''' it's becomes it''s. Nothing is returned as Nothing, and the callers' &amp; and AppendFormat
-    ''' write that as empty text, giving ''.
-    ''' </summary>
-    Private Function TextoSQL(valor As String) As String
-        If valor Is Nothing Then
-            Return Nothing
-        End If
-        Return valor.Replace("'", "''")
-    End Function
-
-    ''' <summary>
     ''' Builds yyyyMMdd HH:mm:ss from the numeric parts with fixed zero padding, so the result does
     ''' not depend on culture. For example, year 987, month 3, day 5 gives "09870305". With
     ''' traerHoraReal False the time is always " 00:00:00". With True the real 24-hour time follows,

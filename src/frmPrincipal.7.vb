@@ -171,7 +171,7 @@ Partial Public Class frmPrincipal
 
         Dim UltimoRubro As Integer = 0
 
-        If _rubros.Rows.Count > 0 Then
+        If _rubros.Rows.Count > 0 AndAlso Not IsDBNull(_rubros.Rows(0)("IdRubro")) Then
             UltimoRubro = Integer.Parse(_rubros.Rows(0)("IdRubro").ToString())
         Else
             UltimoRubro = 0
@@ -186,7 +186,7 @@ Partial Public Class frmPrincipal
 
         Dim UltimaMarca As Integer = 0
 
-        If _marca.Rows.Count > 0 Then
+        If _marca.Rows.Count > 0 AndAlso Not IsDBNull(_marca.Rows(0)("IdMarca")) Then
             UltimaMarca = Integer.Parse(_marca.Rows(0)("IdMarca").ToString())
         Else
             UltimaMarca = 0

@@ -60,6 +60,199 @@ Partial Public Class frmPrincipal
 #End Region 'Ok
 
 #Region "Migraciones"
+    ''' <summary>
+    ''' Runs the migration of every checked module, in order, inside one SQL Server transaction.
+    ''' An error leaves the transaction open for the caller's Catch, which rolls it back.
+    ''' </summary>
+    Private Sub ProcesoGeneral()
+        Dim TablaActual As Long = 0
+
+        _stb = New StringBuilder
+
+        _cantTablasSQLServer = 0
+        For Each chb As CheckBox In {chbRubros, chbMarcas, chbProductos, chbEmpleados, chbTransportistas, chbProveedores}
+            If chb.Checked Then _cantTablasSQLServer += 1
+        Next
+        ' Clientes and Ventas take two steps each.
+        If chbClientes.Checked Then _cantTablasSQLServer += 2
+        If chbVentas.Checked Then _cantTablasSQLServer += 2
+
+        _sql.BeginTran()
+
+        If chbRubros.Checked Then
+            MigrarTablaRubros(TablaActual)
+            AnotarInfo("Rubros")
+        End If
+        If chbMarcas.Checked Then
+            MigrarTablaMarcas(TablaActual)
+            AnotarInfo("Marcas")
+        End If
+        If chbProductos.Checked Then
+            MigrarTablaProductos(TablaActual)
+            AnotarInfo("Productos")
+        End If
+        If chbEmpleados.Checked Then
+            MigrarTablaPersonasEmpleados(TablaActual)
+            AnotarInfo("Empleados")
+        End If
+        If chbTransportistas.Checked Then
+            MigrarTablaPersonasTransportistas(TablaActual)
+            AnotarInfo("Transportistas")
+        End If
+        If chbProveedores.Checked Then
+            MigrarTablaPersonasProveedores(TablaActual)
+            AnotarInfo("Proveedores")
+        End If
+        If chbClientes.Checked Then
+            MigrarTablaCalles(TablaActual)
+            AnotarInfo("Calles")
+            MigrarTablaPersonasClientes(TablaActual)
+            AnotarInfo("Clientes")
+        End If
+        If chbVentas.Checked Then
+            MigrarTablaVentas(TablaActual)
+            AnotarInfo("Ventas")
+            ActualizaTablaVentasNumeros(TablaActual)
+            AnotarInfo("VentasNumeros")
+        End If
+
+        _sql.CommitTran()
+    End Sub
+
+    ''' <summary>
+    ''' Records the step just run and its records in _info, which Ctrl+I shows.
+    ''' </summary>
+    Private Sub AnotarInfo(tabla As String)
+        _info.AppendLine(tabla & ": " & _regActual.ToString & " / " & _registros.ToString)
+    End Sub
+
+    Public Sub MigrarTablaRubros(ByRef TablaActual As Long)
+        MigrarTablaNombres(TablaActual, "Familias", "Rubros", "SELECT id_familia, familia FROM Familias", AddressOf ExisteNombreRubro, AddressOf GetUltimoRubro, "INSERT INTO Rubros (IdRubro, NombreRubro) VALUES (@Id, @Nombre)")
+    End Sub
+
+    Public Sub MigrarTablaMarcas(ByRef TablaActual As Long)
+        MigrarTablaNombres(TablaActual, "Marcas", "Marcas", "SELECT id_marca, marca FROM Marcas", AddressOf ExisteNombreMarca, AddressOf GetUltimaMarca, "INSERT INTO Marcas (IdMarca, NombreMarca) VALUES (@Id, @Nombre)")
+    End Sub
+
+    ''' <summary>
+    ''' Each source row (id, name) whose name is not in the destination yet is inserted with the
+    ''' next id below 9999; names already there are left as they are.
+    ''' </summary>
+    Private Sub MigrarTablaNombres(ByRef TablaActual As Long, tablaOrigen As String, tablaDestino As String, consulta As String, existeNombre As Func(Of String, Boolean), getUltimoId As Func(Of Integer), insert As String)
+        Dim dt As DataTable
+        Dim nombre As String
+
+        _regActual = 0
+
+        IndicadorMigracionSQLServer(TablaActual)
+
+        Me.lblTablaActual.Text = tablaOrigen 'Tabla de Mysql
+        Me.lblTablaDestino.Text = tablaDestino 'Tabla de Sql Server
+
+        Log.Escribir("Migro tabla " + Me.lblTablaDestino.Text + ".")
+
+        Me.tslPie.Text = "Haciendo consulta MySQL de " + tablaOrigen + " para " + tablaDestino + "."
+        Application.DoEvents()
+
+        dt = _mys.GetDataTable(consulta)
+        _registros = dt.Rows.Count
+
+        Me.tslPie.Text = "Recorriendo registros de " + tablaOrigen + " para " + tablaDestino + "."
+
+        For Each dr As DataRow In dt.Rows
+            If CancelarProceso Then
+                Throw New Exception("Proceso Cancelado por el Usuario.")
+            End If
+
+            Me.SetRegistros()
+
+            nombre = dr(1).ToString
+            If Not existeNombre(nombre) Then
+                _sql.Execute(insert, New SqlClient.SqlParameter("@Id", getUltimoId() + 1), New SqlClient.SqlParameter("@Nombre", nombre))
+            End If
+
+            _regActual += 1
+        Next
+
+        Me.SetRegistros()
+    End Sub
+
+    ''' <summary>
+    ''' Migrates the Articulos of the "Cargar Información" join in the mode of the Productos tab:
+    ''' products only, products with branch 1's cost, stock and list 1's price, or only the size and
+    ''' unit of products that already exist.
+    ''' </summary>
+    Public Sub MigrarTablaProductos(ByRef TablaActual As Long)
+        Dim dt As DataTable
+        Dim idProducto As String
+        Dim descripcion As String
+        Dim unidad As String
+        Dim tamano As Decimal
+        Dim conTamano As Boolean
+        Dim valores As Object()
+
+        _regActual = 0
+
+        IndicadorMigracionSQLServer(TablaActual)
+
+        Me.lblTablaActual.Text = "Articulos" 'Tabla de Mysql
+        Me.lblTablaDestino.Text = "Productos" 'Tabla de Sql Server
+
+        Log.Escribir("Migro tabla " + Me.lblTablaDestino.Text + ".")
+
+        Me.tslPie.Text = "Haciendo consulta MySQL de Articulos para Productos."
+        Application.DoEvents()
+
+        dt = _mys.GetDataTable("SELECT * FROM Articulos A INNER JOIN Marcas M ON M.id_marca = A.id_marca INNER JOIN Familias F ON F.id_familia = A.id_flia ORDER BY id_articulo")
+        _registros = dt.Rows.Count
+
+        Me.tslPie.Text = "Recorriendo registros de Articulos para Productos."
+
+        For Each dr As DataRow In dt.Rows
+            If CancelarProceso Then
+                Throw New Exception("Proceso Cancelado por el Usuario.")
+            End If
+
+            Me.SetRegistros()
+
+            idProducto = dr("id_articulo").ToString
+            descripcion = dr("descripcion").ToString
+            unidad = dr("unidad").ToString
+            tamano = 0
+            Decimal.TryParse(dr("tamanio").ToString, tamano)
+
+            If Me.rdbProductosSoloTamaniosKG.Checked Then
+                If ExisteProducto(idProducto) Then
+                    ' Size and unit go together or not at all, as in Productos_I.
+                    conTamano = tamano > 0 And Not String.IsNullOrEmpty(unidad)
+                    _sql.Execute("UPDATE Productos SET Tamano = @Tamano, IdUnidadDeMedida = @IdUnidadDeMedida WHERE IdProducto = @IdProducto", _
+                                 New SqlClient.SqlParameter("@Tamano", If(conTamano, CObj(tamano), DBNull.Value)), _
+                                 New SqlClient.SqlParameter("@IdUnidadDeMedida", If(conTamano, CObj(unidad), DBNull.Value)), _
+                                 New SqlClient.SqlParameter("@IdProducto", idProducto))
+                End If
+            Else
+                ' The arguments of Productos_I and Productos_U, which take the same list.
+                valores = {idProducto, descripcion, tamano, unidad, GetMarca(dr("marca").ToString), 0, GetRubro(dr("familia").ToString), 0, 0, "IVA", 21D, -1D, _
+                           True, GetEstado(CInt(dr("estado"))), False, False, dr("codbarra").ToString, False, False, "", False, False, True, True, 1, False, False, False, _
+                           "", "", "", "", 0, False, 1, 0D, 0, "", "", False, False, False, False, "", False, 0, 0L, "", "", False, _
+                           0D, 0D, 0D, 0D, 0D, 0D, 0D, 0D, 0D, 0D, False, Nothing, Nothing, 0D, "", Nothing, False, Nothing, _
+                           "", False, 0D, "", 0, 0, 0, False, 0, 0D, "", False, False, 0D, 0D, 0D, 0D}
+                _sql.Execute(CStr(CallByName(Me, If(ExisteProducto(idProducto), "Productos_U", "Productos_I"), CallType.Method, valores)))
+
+                If Me.rdbProductosYRelacionados.Checked Then
+                    _sql.Execute(CStr(CallByName(Me, If(ExisteProductoSucursal(idProducto, 1), "ProductosSucursales_U", "ProductosSucursales_I"), CallType.Method, _
+                                                 idProducto, 1, 0D, CDec(dr("costo")), CDec(dr("stock")), 0D, 0D, 0D, "Migrador", "", 0D, 0D, 0D, 0D)))
+                    _sql.Execute(CStr(CallByName(Me, If(ExisteProductoSucursalPrecio(idProducto, 1, 1), "ProductosSucursalesPrecios_U", "ProductosSucursalesPrecios_I"), CallType.Method, _
+                                                 idProducto, 1, 1, CDec(dr("precio")), Date.Now, "Migrador")))
+                End If
+            End If
+
+            _regActual += 1
+        Next
+
+        Me.SetRegistros()
+    End Sub
+
     Public Sub MigrarTablaPersonasTransportistas(ByRef TablaActual As Long)
         Dim dt As DataTable
         Dim observacion As String = String.Empty
