@@ -1,0 +1,113 @@
+Public Class MigracionTests
+
+    Private Shared Function Filas(consulta As String) As String()
+        Return Leer(consulta).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) If(IsDBNull(v), "NULL", v.ToString)))).ToArray
+    End Function
+
+    <Fact>
+    Public Sub RubrosEnUnDestinoNuevoTomanLosIdsDesdeUno()
+        DestinoInicial()
+        ConFormulario(
+            Sub(f)
+                Modulos(f, f.chbRubros)
+                Migrar(f)
+            End Sub)
+        Assert.Equal({"1|ALMACEN", "2|BEBIDAS", "3|LIMPIEZA", "9999|SIN RUBRO"}, Filas("SELECT IdRubro, NombreRubro FROM Rubros ORDER BY IdRubro"))
+    End Sub
+
+    <Fact>
+    Public Sub MarcasSoloAgreganLosNombresQueFaltan()
+        DestinoInicial()
+        Ejecutar("INSERT INTO Marcas (IdMarca, NombreMarca) VALUES (7, 'COCA COLA')")
+        ConFormulario(
+            Sub(f)
+                Modulos(f, f.chbMarcas)
+                Migrar(f)
+            End Sub)
+        Assert.Equal({"7|COCA COLA", "8|ARCOR", "9|LA SERENISIMA", "9999|SIN MARCA"}, Filas("SELECT IdMarca, NombreMarca FROM Marcas ORDER BY IdMarca"))
+    End Sub
+
+    <Fact>
+    Public Sub ProductosTodoConCostoStockYPrecio()
+        DestinoInicial()
+        ConFormulario(
+            Sub(f)
+                Modulos(f, f.chbRubros, f.chbMarcas, f.chbProductos)
+                f.rdbProductosYRelacionados.Checked = True
+                Migrar(f)
+            End Sub)
+        Assert.Equal({"1001|GALLETITAS DULCES|0.5000|KG|1|1|True|7790001000011|21.0000",
+                      "1002|GASEOSA COLA 2L|2.0000|LT|2|2|True|7790002000028|21.0000",
+                      "1003|LECHE ENTERA|NULL|NULL|3|1|False|NULL|21.0000",
+                      "1005|CHOCOLATE D´ONOFRIO|NULL|NULL|1|1|True|7790005000059|21.0000"},
+                     Filas("SELECT IdProducto, NombreProducto, Tamano, IdUnidadDeMedida, IdMarca, IdRubro, Activo, CodigoDeBarras, Alicuota FROM Productos ORDER BY IdProducto"))
+        Assert.Equal({"1001|50.0000|100.0000", "1002|300.0000|24.0000", "1003|100.0000|0.0000", "1005|120.5000|35.0000"},
+                     Filas("SELECT IdProducto, PrecioCosto, Stock FROM ProductosSucursales WHERE IdSucursal = 1 ORDER BY IdProducto"))
+        Assert.Equal({"1001|80.0000", "1002|450.0000", "1003|150.0000", "1005|199.9000"},
+                     Filas("SELECT IdProducto, PrecioVenta FROM ProductosSucursalesPrecios WHERE IdSucursal = 1 AND IdListaPrecios = 1 ORDER BY IdProducto"))
+    End Sub
+
+    <Fact>
+    Public Sub ProductosSoloSinSucursalesNiPrecios()
+        DestinoInicial()
+        ConFormulario(
+            Sub(f)
+                Modulos(f, f.chbProductos)
+                f.rdbProductos.Checked = True
+                Migrar(f)
+            End Sub)
+        ' Without Rubros and Marcas migrated, every product gets the reserved 9999 rows.
+        Assert.Equal({"1001|9999|9999", "1002|9999|9999", "1003|9999|9999", "1005|9999|9999"}, Filas("SELECT IdProducto, IdMarca, IdRubro FROM Productos ORDER BY IdProducto"))
+        Assert.Equal(0, CInt(Valor("SELECT COUNT(*) FROM ProductosSucursales")))
+        Assert.Equal(0, CInt(Valor("SELECT COUNT(*) FROM ProductosSucursalesPrecios")))
+    End Sub
+
+    <Fact>
+    Public Sub SoloTamanioActualizaLosProductosQueExistenYNoCreaOtros()
+        DestinoInicial()
+        Ejecutar("INSERT INTO Productos (IdProducto, NombreProducto, Tamano, IdUnidadDeMedida) VALUES ('1001', 'GALLETITAS', NULL, NULL), ('1003', 'LECHE', 9, 'KG')")
+        ConFormulario(
+            Sub(f)
+                Modulos(f, f.chbProductos)
+                f.rdbProductosSoloTamaniosKG.Checked = True
+                Migrar(f)
+            End Sub)
+        Assert.Equal({"1001|GALLETITAS|0.5000|KG", "1003|LECHE|NULL|NULL"}, Filas("SELECT IdProducto, NombreProducto, Tamano, IdUnidadDeMedida FROM Productos ORDER BY IdProducto"))
+    End Sub
+
+    <Fact>
+    Public Sub EmpleadosTransportistasYProveedoresDeLasPersonas()
+        DestinoInicial()
+        ConFormulario(
+            Sub(f)
+                Modulos(f, f.chbEmpleados, f.chbTransportistas, f.chbProveedores)
+                Migrar(f)
+            End Sub)
+        Assert.Equal({"COD|1|PEREZ JUAN|SAN MARTIN 123 2A|2000|True", "COD|2|GOMEZ ANA|MITRE 45 |2132|True"},
+                     Filas("SELECT TipoDocEmpleado, NroDocEmpleado, NombreEmpleado, Direccion, IdLocalidad, EsVendedor FROM Empleados ORDER BY NroDocEmpleado"))
+        Assert.Equal({"10|TRANSPORTES SUR|3000|6|30-11111111-1|Entrega" & vbLf & "los martes", "11|EXPRESO D'AGOSTINO|2000|4|30-22222222-2|"},
+                     Filas("SELECT IdTransportista, NombreTransportista, IdLocalidadTransportista, IdCategoriaFiscalTransportista, CuitTransportista, Observacion FROM Transportistas ORDER BY IdTransportista"))
+        Assert.Equal({"501|501|DISTRIBUIDORA ONEIL SA|2000|True", "502|502|MAYORISTA CENTRO SRL|2000|True"},
+                     Filas("SELECT IdProveedor, CodigoProveedor, NombreProveedor, IdLocalidadProveedor, Activo FROM Proveedores ORDER BY IdProveedor"))
+    End Sub
+
+    <Fact>
+    Public Sub ClientesConSusCallesZonaYVendedor()
+        DestinoInicial()
+        ConFormulario(
+            Sub(f)
+                Modulos(f, f.chbClientes)
+                Migrar(f)
+            End Sub)
+        Assert.Equal({"BELGRANO|2000", "CORDOBA|3000", "MITRE|2132", "O'HIGGINS|2000", "POR MIGRACION|9999", "SAN MARTIN|2000"},
+                     Filas("SELECT NombreCalle, IdLocalidad FROM Calles ORDER BY NombreCalle, IdLocalidad"))
+        Assert.Equal("General", Valor("SELECT IdZonaGeografica FROM ZonasGeograficas"))
+        Assert.Equal("Sin Migrar", Valor("SELECT Direccion FROM Empleados WHERE TipoDocEmpleado = 'COD' AND NroDocEmpleado = 1"))
+        Assert.Equal({"101|MARIA LOPEZ|2000|20123456789|DNI|12345678|2|2020-05-10 10:30|1980-02-29",
+                      "102|JOSE D´ALESSANDRO|3000||NULL|NULL|1|1900-01-01 00:00|1900-01-01",
+                      "103|ANA RUIZ|2132||NULL|NULL|1|1900-01-01 00:00|1900-01-01"},
+                     Leer("SELECT IdCliente, NombreCliente, IdLocalidad, Cuit, TipoDocCliente, NroDocCliente, IdCategoriaFiscal, FechaAlta, FechaNacimiento FROM Clientes ORDER BY IdCliente").Rows.Cast(Of DataRow).
+                         Select(Function(r) String.Join("|", r(0), r(1), r(2), r(3), If(IsDBNull(r(4)), "NULL", r(4)), If(IsDBNull(r(5)), "NULL", r(5)), r(6), CDate(r(7)).ToString("yyyy-MM-dd HH:mm"), CDate(r(8)).ToString("yyyy-MM-dd"))))
+    End Sub
+
+End Class
