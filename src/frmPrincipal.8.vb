@@ -398,7 +398,8 @@ Partial Public Class frmPrincipal
             Application.DoEvents()
 
             'Poblamos tabla de ventas 
-            sql = String.Format("SELECT * FROM ventas WHERE FechaDoc >= '{0} 00:00:00' AND FechaDoc <= '{1} 23:59:59'", Me.dtpVentasDesde.Value.ToString("yyyyMMdd"), Me.dtpVentasHasta.Value.ToString("yyyyMMdd"))
+            ' MySQL reads a datetime literal only with its delimiters, as in 'yyyy-MM-dd HH:mm:ss'.
+            sql = String.Format("SELECT * FROM ventas WHERE FechaDoc >= '{0} 00:00:00' AND FechaDoc <= '{1} 23:59:59'", Me.dtpVentasDesde.Value.ToString("yyyy-MM-dd"), Me.dtpVentasHasta.Value.ToString("yyyy-MM-dd"))
 
             dt = _mys.GetDataTable(sql)
             Log.Escribir("Query ejecutada: " + sql)

@@ -110,4 +110,53 @@ Public Class MigracionTests
                          Select(Function(r) String.Join("|", r(0), r(1), r(2), r(3), If(IsDBNull(r(4)), "NULL", r(4)), If(IsDBNull(r(5)), "NULL", r(5)), r(6), CDate(r(7)).ToString("yyyy-MM-dd HH:mm"), CDate(r(8)).ToString("yyyy-MM-dd"))))
     End Sub
 
+    <Fact>
+    Public Sub VentasDelRangoConImpuestosProductosYVentasNumeros()
+        DestinoInicial()
+        ConFormulario(
+            Sub(f)
+                Modulos(f, f.chbProductos)
+                f.rdbProductos.Checked = True
+                f.chbVentas.Checked = True
+                f.dtpVentasDesde.Value = New Date(2024, 1, 1)
+                f.dtpVentasHasta.Value = New Date(2024, 1, 31)
+                Migrar(f)
+            End Sub)
+        ' The AN sale maps to no type and the sale of client 0 is left out; the credit note is negated.
+        Assert.Equal({"FACT|A|100|101|100.0000|121.0000||3", "FACT|A|103|102|450.0000|544.5000||2", "FACT|B|101|102|50.0000|60.5000|ANULADO|1", "NCRED|A|5|101|-50.0000|-60.5000||1"},
+                     Filas("SELECT IdTipoComprobante, Letra, NumeroComprobante, IdCliente, SubTotal, ImporteTotal, IdEstadoComprobante, IdFormasPago FROM Ventas ORDER BY IdTipoComprobante, Letra, NumeroComprobante"))
+        Assert.Equal({"FACT|100|21.0000", "FACT|101|10.5000", "FACT|103|94.5000", "NCRED|5|-10.5000"},
+                     Filas("SELECT IdTipoComprobante, NumeroComprobante, Importe FROM VentasImpuestos ORDER BY IdTipoComprobante, NumeroComprobante"))
+        ' After the unknown product of sale 103 its later lines are left out too.
+        Assert.Equal({"FACT|100|1|1001|1.0000", "FACT|100|2|1005|1.0000", "FACT|101|1|1001|1.0000", "FACT|103|1|1002|1.0000", "NCRED|5|1|1001|-1.0000"},
+                     Filas("SELECT IdTipoComprobante, NumeroComprobante, Orden, IdProducto, Cantidad FROM VentasProductos ORDER BY IdTipoComprobante, NumeroComprobante, Orden"))
+        Assert.Equal("Inexistente", Valor("SELECT NombreEmpleado FROM Empleados WHERE NroDocEmpleado = 7"))
+        Assert.Equal({"FACT|A|103", "FACT|B|101", "NCRED|A|5", "NDEB|A|0"},
+                     Filas("SELECT IdTipoComprobante, LetraFiscal, Numero FROM VentasNumeros WHERE IdTipoComprobante IN ('FACT', 'NCRED', 'NDEB') ORDER BY IdTipoComprobante, LetraFiscal"))
+    End Sub
+
+    <Fact>
+    Public Sub UnaSegundaCorridaActualizaEnLugarDeInsertarOtraVez()
+        Dim tablas As String() = {"Rubros", "Marcas", "Productos", "ProductosSucursales", "ProductosSucursalesPrecios", "Empleados", "Transportistas", "Proveedores", "Calles", "Clientes", "Ventas", "VentasProductos"}
+        Dim cuenta As Func(Of String()) = Function() tablas.Select(Function(t) t & " " & Valor("SELECT COUNT(*) FROM " & t).ToString).ToArray
+        Dim primera As String() = Nothing
+        DestinoInicial()
+        ConFormulario(
+            Sub(f)
+                f.chbVentas.Checked = True
+                f.dtpVentasDesde.Value = New Date(2024, 1, 1)
+                f.dtpVentasHasta.Value = New Date(2024, 1, 31)
+                Migrar(f)
+                primera = cuenta()
+                Ejecutar("UPDATE Clientes SET NombreCliente = 'CAMBIADO' WHERE IdCliente = 101")
+                Ejecutar("UPDATE ProductosSucursalesPrecios SET PrecioVenta = 1 WHERE IdProducto = '1001'")
+                Ejecutar("UPDATE Transportistas SET NombreTransportista = 'CAMBIADO' WHERE IdTransportista = 10")
+                Migrar(f)
+            End Sub)
+        Assert.Equal(primera, cuenta())
+        Assert.Equal("MARIA LOPEZ", Valor("SELECT NombreCliente FROM Clientes WHERE IdCliente = 101"))
+        Assert.Equal(80D, CDec(Valor("SELECT PrecioVenta FROM ProductosSucursalesPrecios WHERE IdProducto = '1001'")))
+        Assert.Equal("TRANSPORTES SUR", Valor("SELECT NombreTransportista FROM Transportistas WHERE IdTransportista = 10"))
+    End Sub
+
 End Class
