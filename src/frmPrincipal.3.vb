@@ -238,6 +238,8 @@ Partial Public Class frmPrincipal
             If e.Control And e.KeyCode = Keys.I Then
                 Me.rtbInfo.Text = _info.ToString
                 Me.rtbInfo.Visible = Not Me.rtbInfo.Visible
+                ' The panel lies under the tabs in the designer's order; bring it over them.
+                Me.rtbInfo.BringToFront()
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -26,6 +26,7 @@ Public Class IniciarDatosTests
 
                 Llamar(f, "frmPrincipal_KeyUp", f, New KeyEventArgs(Keys.Control Or Keys.I))
                 Assert.True(f.rtbInfo.Visible)
+                Assert.Equal(0, f.rtbInfo.Parent.Controls.GetChildIndex(f.rtbInfo))
                 Assert.Equal({"Rubros: 3 / 3", "Marcas: 3 / 3"}, f.rtbInfo.Lines.Where(Function(l) l <> "").ToArray)
 
                 f.btnCargarInfo.PerformClick()
