@@ -50,8 +50,9 @@ Public Class Session
                         Send(w.ToArray)
                 End Select
             Loop
-        Catch ex As IOException
-        Catch ex As ObjectDisposedException
+        Catch ex As Exception
+            ' A broken connection ends this session only, never the stand-in.
+            If TypeOf ex IsNot IOException AndAlso TypeOf ex IsNot ObjectDisposedException Then Console.WriteLine(ex.ToString)
         Finally
             Try
                 EndTransaction(False)
