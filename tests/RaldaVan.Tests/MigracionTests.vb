@@ -7,11 +7,7 @@ Public Class MigracionTests
     <Fact>
     Public Sub RubrosEnUnDestinoNuevoTomanLosIdsDesdeUno()
         DestinoInicial()
-        ConFormulario(
-            Sub(f)
-                Modulos(f, f.chbRubros)
-                Migrar(f)
-            End Sub)
+        MigrarCon(Sub(f) Modulos(f, f.chbRubros))
         Assert.Equal({"1|ALMACEN", "2|BEBIDAS", "3|LIMPIEZA", "9999|SIN RUBRO"}, Filas("SELECT IdRubro, NombreRubro FROM Rubros ORDER BY IdRubro"))
     End Sub
 
@@ -19,22 +15,17 @@ Public Class MigracionTests
     Public Sub MarcasSoloAgreganLosNombresQueFaltan()
         DestinoInicial()
         Ejecutar("INSERT INTO Marcas (IdMarca, NombreMarca) VALUES (7, 'COCA COLA')")
-        ConFormulario(
-            Sub(f)
-                Modulos(f, f.chbMarcas)
-                Migrar(f)
-            End Sub)
+        MigrarCon(Sub(f) Modulos(f, f.chbMarcas))
         Assert.Equal({"7|COCA COLA", "8|ARCOR", "9|LA SERENISIMA", "9999|SIN MARCA"}, Filas("SELECT IdMarca, NombreMarca FROM Marcas ORDER BY IdMarca"))
     End Sub
 
     <Fact>
     Public Sub ProductosTodoConCostoStockYPrecio()
         DestinoInicial()
-        ConFormulario(
+        MigrarCon(
             Sub(f)
                 Modulos(f, f.chbRubros, f.chbMarcas, f.chbProductos)
                 f.rdbProductosYRelacionados.Checked = True
-                Migrar(f)
             End Sub)
         Assert.Equal({"1001|GALLETITAS DULCES|0.5000|KG|1|1|True|7790001000011|21.0000",
                       "1002|GASEOSA COLA 2L|2.0000|LT|2|2|True|7790002000028|21.0000",
@@ -50,11 +41,10 @@ Public Class MigracionTests
     <Fact>
     Public Sub ProductosSoloSinSucursalesNiPrecios()
         DestinoInicial()
-        ConFormulario(
+        MigrarCon(
             Sub(f)
                 Modulos(f, f.chbProductos)
                 f.rdbProductos.Checked = True
-                Migrar(f)
             End Sub)
         ' Without Rubros and Marcas migrated, every product gets the reserved 9999 rows.
         Assert.Equal({"1001|9999|9999", "1002|9999|9999", "1003|9999|9999", "1005|9999|9999"}, Filas("SELECT IdProducto, IdMarca, IdRubro FROM Productos ORDER BY IdProducto"))
@@ -66,11 +56,10 @@ Public Class MigracionTests
     Public Sub SoloTamanioActualizaLosProductosQueExistenYNoCreaOtros()
         DestinoInicial()
         Ejecutar("INSERT INTO Productos (IdProducto, NombreProducto, Tamano, IdUnidadDeMedida) VALUES ('1001', 'GALLETITAS', NULL, NULL), ('1003', 'LECHE', 9, 'KG')")
-        ConFormulario(
+        MigrarCon(
             Sub(f)
                 Modulos(f, f.chbProductos)
                 f.rdbProductosSoloTamaniosKG.Checked = True
-                Migrar(f)
             End Sub)
         Assert.Equal({"1001|GALLETITAS|0.5000|KG", "1003|LECHE|NULL|NULL"}, Filas("SELECT IdProducto, NombreProducto, Tamano, IdUnidadDeMedida FROM Productos ORDER BY IdProducto"))
     End Sub
@@ -78,11 +67,7 @@ Public Class MigracionTests
     <Fact>
     Public Sub EmpleadosTransportistasYProveedoresDeLasPersonas()
         DestinoInicial()
-        ConFormulario(
-            Sub(f)
-                Modulos(f, f.chbEmpleados, f.chbTransportistas, f.chbProveedores)
-                Migrar(f)
-            End Sub)
+        MigrarCon(Sub(f) Modulos(f, f.chbEmpleados, f.chbTransportistas, f.chbProveedores))
         Assert.Equal({"COD|1|PEREZ JUAN|SAN MARTIN 123 2A|2000|True", "COD|2|GOMEZ ANA|MITRE 45 |2132|True"},
                      Filas("SELECT TipoDocEmpleado, NroDocEmpleado, NombreEmpleado, Direccion, IdLocalidad, EsVendedor FROM Empleados ORDER BY NroDocEmpleado"))
         Assert.Equal({"10|TRANSPORTES SUR|3000|6|30-11111111-1|Entrega" & vbLf & "los martes", "11|EXPRESO D'AGOSTINO|2000|4|30-22222222-2|"},
@@ -94,11 +79,7 @@ Public Class MigracionTests
     <Fact>
     Public Sub ClientesConSusCallesZonaYVendedor()
         DestinoInicial()
-        ConFormulario(
-            Sub(f)
-                Modulos(f, f.chbClientes)
-                Migrar(f)
-            End Sub)
+        MigrarCon(Sub(f) Modulos(f, f.chbClientes))
         Assert.Equal({"BELGRANO|2000", "CORDOBA|3000", "MITRE|2132", "O'HIGGINS|2000", "POR MIGRACION|9999", "SAN MARTIN|2000"},
                      Filas("SELECT NombreCalle, IdLocalidad FROM Calles ORDER BY NombreCalle, IdLocalidad"))
         Assert.Equal("General", Valor("SELECT IdZonaGeografica FROM ZonasGeograficas"))
@@ -113,14 +94,13 @@ Public Class MigracionTests
     <Fact>
     Public Sub VentasDelRangoConImpuestosProductosYVentasNumeros()
         DestinoInicial()
-        ConFormulario(
+        MigrarCon(
             Sub(f)
                 Modulos(f, f.chbProductos)
                 f.rdbProductos.Checked = True
                 f.chbVentas.Checked = True
                 f.dtpVentasDesde.Value = New Date(2024, 1, 1)
                 f.dtpVentasHasta.Value = New Date(2024, 1, 31)
-                Migrar(f)
             End Sub)
         ' The AN sale maps to no type and the sale of client 0 is left out; the credit note is negated.
         Assert.Equal({"FACT|A|100|101|100.0000|121.0000||3", "FACT|A|103|102|450.0000|544.5000||2", "FACT|B|101|102|50.0000|60.5000|ANULADO|1", "NCRED|A|5|101|-50.0000|-60.5000||1"},

@@ -109,6 +109,17 @@ Module Pantalla
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Sets the form up and runs ProcesoGeneral on it.
+    ''' </summary>
+    Public Sub MigrarCon(preparar As Action(Of frmPrincipal))
+        ConFormulario(
+            Sub(f)
+                preparar(f)
+                Migrar(f)
+            End Sub)
+    End Sub
+
     Public Function Leer(consulta As String) As DataTable
         Dim tabla As New DataTable
         Using cn As New SqlConnection(Destino)
