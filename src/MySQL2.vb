@@ -43,6 +43,8 @@ Public Class MySQL2
     ''' </summary>
     Public Sub BeginTran()
         _tr = _cn.BeginTransaction()
+        ' The shared command must carry the transaction, or ODBC refuses to run it.
+        _cm.Transaction = _tr
     End Sub
     ''' <summary>
     ''' Marca el final de la transacción

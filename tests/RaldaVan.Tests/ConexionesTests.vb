@@ -20,6 +20,14 @@ Public Class ConexionesTests
                 f.txtClaveODBC.Text = "equivocada"
                 Assert.Contains("Access denied for user 'alnevel'", Assert.Single(Mensajes(Sub() f.btnTestODBC.PerformClick())))
                 Assert.True(f.btnTestODBC.Enabled)
+                ' A read inside a source transaction runs in that transaction.
+                f.txtClaveODBC.Text = "alnevel"
+                Dim mys As New MySQL2(CStr(Llamar(f, "GetCadenaOrigen")))
+                mys.OpenConection()
+                mys.BeginTran()
+                Assert.Equal(3, mys.GetDataTable("SELECT * FROM Localidades").Rows.Count)
+                mys.RollbackTran()
+                mys.CloseConection()
             End Sub)
     End Sub
 
