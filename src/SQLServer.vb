@@ -55,6 +55,8 @@ Public Class SQLServer
     ''' Descarta el resto de la transacción en curso
     ''' </summary>
     Public Sub RollbackTran()
+        ' An error before BeginTran, such as a failed login, leaves nothing to undo.
+        If Not _transaccionCreada Then Exit Sub
         _tr.Rollback()
         _transaccionCreada = False
     End Sub

@@ -58,7 +58,7 @@ Partial Public Class frmPrincipal
 
     ''' <summary>
     ''' InitializeComponent must run first because the controls declared above are Nothing until it
-    ''' runs. Only then is the StringBuilder created. Any extra setup belongs after both.
+    ''' runs. Only then are the StringBuilders created. Any extra setup belongs after both.
     ''' </summary>
     Public Sub New()
 
@@ -67,6 +67,8 @@ Partial Public Class frmPrincipal
 
         ' Agregue cualquier inicialización después de la llamada a InitializeComponent().
         Me._info = New StringBuilder()
+        ' The error report of "Iniciar Datos" reads it even when the run fails before ProcesoGeneral.
+        Me._stb = New StringBuilder()
 
     End Sub
 

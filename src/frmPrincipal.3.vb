@@ -54,7 +54,7 @@ Partial Public Class frmPrincipal
         Try
             Me.Cursor = Cursors.WaitCursor
             ' The Finally block does not re-enable this button. It comes back only through
-            ' btnCargarInfo, which is enabled after a successful run.
+            ' btnCargarInfo, which the Finally block enables again.
             Me.btnDatosSQLServer.Enabled = False
 
             _info.Length = 0
@@ -89,7 +89,6 @@ Partial Public Class frmPrincipal
 
             Me.tmrTiempo.Stop()
             MessageBox.Show("!!! PROCESO FINALIZADO EXITOSAMENTE !!!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            Me.btnCargarInfo.Enabled = True
         Catch ex As Exception
             Me.Cursor = Cursors.Default
             Me.tmrTiempo.Stop()
@@ -124,6 +123,7 @@ Partial Public Class frmPrincipal
             Me.btnSalir.Enabled = True
             Me.btnTestODBC.Enabled = True
             Me.btnTestSQL.Enabled = True
+            Me.btnCargarInfo.Enabled = True
 
         End Try
     End Sub
@@ -271,6 +271,9 @@ Partial Public Class frmPrincipal
             Me._mys = Nothing
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            ' A failed load closes the source and can be tried again.
+            If Me._mys IsNot Nothing Then Me._mys.CloseConection()
+            Me.btnCargarInfo.Enabled = True
         End Try
     End Sub
 

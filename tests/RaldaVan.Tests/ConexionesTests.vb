@@ -35,6 +35,11 @@ Public Class ConexionesTests
     Public Sub CargarInformacionLlenaLasGrillasYHabilitaIniciarDatos()
         ConFormulario(
             Sub(f)
+                ' A failed load can be tried again.
+                f.txtClaveODBC.Text = "equivocada"
+                Assert.Contains("Access denied for user 'alnevel'", Assert.Single(Mensajes(Sub() f.btnCargarInfo.PerformClick())))
+                Assert.True(f.btnCargarInfo.Enabled)
+                f.txtClaveODBC.Text = "alnevel"
                 Assert.Empty(Mensajes(Sub() f.btnCargarInfo.PerformClick()))
                 Assert.Equal(3, CType(f.dgvMarcas.DataSource, DataTable).Rows.Count)
                 Assert.Equal(3, CType(f.dgvRubros.DataSource, DataTable).Rows.Count)

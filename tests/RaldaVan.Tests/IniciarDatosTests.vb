@@ -14,6 +14,8 @@ Public Class IniciarDatosTests
                 f.btnCargarInfo.PerformClick()
                 Assert.Equal("¿Quiere realmente migrar toda la información?", Assert.Single(Mensajes(Sub() f.btnDatosSQLServer.PerformClick(), DialogResult.No)))
                 Assert.Equal(0, CInt(Valor("SELECT COUNT(*) FROM Rubros WHERE IdRubro <> 9999")))
+                ' Not confirming leaves the data to be loaded and migrated again.
+                Assert.True(f.btnCargarInfo.Enabled)
             End Sub)
         ConFormulario(
             Sub(f)
@@ -61,6 +63,13 @@ Public Class IniciarDatosTests
         Assert.Equal(0, CInt(Valor("SELECT COUNT(*) FROM Rubros WHERE IdRubro <> 9999")))
         Assert.Equal(0, CInt(Valor("SELECT COUNT(*) FROM Clientes")))
         Assert.Equal(2, CInt(Valor("SELECT COUNT(*) FROM Calles")))
+        ' A destination that refuses the login is reported the same way.
+        ConFormulario(
+            Sub(f)
+                f.txtClave.Text = "equivocada"
+                f.btnCargarInfo.PerformClick()
+                Assert.StartsWith("!!! ERROR - PROCESO CANCELADO !!! - Login failed for user 'operador'.", Mensajes(Sub() f.btnDatosSQLServer.PerformClick(), DialogResult.Yes).Last)
+            End Sub)
     End Sub
 
 End Class
