@@ -335,7 +335,7 @@ Partial Public Class frmPrincipal
             .AppendFormat(", HoraDomFin2 = '{0}'", TextoSQL(HoraDomFin2))
 
             ' These three flags are written as '1' or '0' inside quotes. The backup, price and
-            ' server flags below are written as 1 or 0 without quotes.
+            ' server flags below are written as 1, 0 or NULL without quotes.
             .AppendFormat(", HorarioCorrido = '{0}'", GetStringFromBoolean(HorarioCorrido))
             .AppendFormat(", HorarioCorridoSab = '{0}'", GetStringFromBoolean(HorarioCorridoSab))
             .AppendFormat(", HorarioCorridoDom = '{0}'", GetStringFromBoolean(HorarioCorridoDom))
@@ -782,6 +782,14 @@ Partial Public Class frmPrincipal
             Return "1"
         End If
         Return "0"
+    End Function
+
+    ''' <summary>
+    ''' A flag with no value gives NULL, unquoted.
+    ''' </summary>
+    Public Function GetStringFromBoolean(valor As Boolean?) As String
+        If Not valor.HasValue Then Return "NULL"
+        Return GetStringFromBoolean(valor.Value)
     End Function
 
     ''' <summary>
