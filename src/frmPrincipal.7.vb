@@ -70,7 +70,8 @@ Partial Public Class frmPrincipal
 
             If IdCalle = 0 Then
 
-                IdCalle = CInt(_sql.GetDataTable("SELECT MAX(IdCalle) FROM Calles").Rows(0)(0) + 1)
+                ' MAX is NULL while Calles is empty, so the first street gets 1.
+                IdCalle = CInt(Val(_sql.GetDataTable("SELECT MAX(IdCalle) FROM Calles").Rows(0)(0).ToString) + 1)
                 _stb.Append("INSERT INTO Calles")
                 _stb.Append("           (IdCalle")
                 _stb.Append("           ,NombreCalle")
@@ -228,6 +229,9 @@ Partial Public Class frmPrincipal
     Public Function GetLocalidad(nombrelocalidad As String) As Integer
         Dim _localidad As DataTable
 
+        ' An empty name would match every locality; it gets the default, as a name not found does.
+        If String.IsNullOrEmpty(nombrelocalidad) Then Return 3700
+
         _localidad = _sql.GetDataTable("SELECT * FROM Localidades WHERE NombreLocalidad LIKE '%" & Replace(nombrelocalidad, "'", "''") & "%'")
 
         Dim localidad As Integer = 0
@@ -317,7 +321,7 @@ Partial Public Class frmPrincipal
                 stbErrores.AppendLine(String.Format("ERROR - Linea: {0} - Id: {1} - Mensaje: {2}.", Row.Table.Rows.IndexOf(Row) + 1, CodigoProveedor, ex.Message))
                 cantidadErrores += 1
 
-                Exit For
+                Throw New Exception("No se grabaron los registros.", New Exception(stbErrores.ToString))
 
             End Try
 
@@ -475,6 +479,8 @@ Partial Public Class frmPrincipal
 
                 If dtLocalidades.Rows.Count <> 0 Then
                     NombreLocalidad = dtLocalidades.Rows(0)("Localidad").ToString
+                Else
+                    NombreLocalidad = String.Empty
                 End If
 
                 IdLocalidad = GetLocalidad(NombreLocalidad)
@@ -497,7 +503,7 @@ Partial Public Class frmPrincipal
 
                 CUIT = Row("CUIT").ToString().Replace("-", "").Replace("_", "").Trim()
 
-                If Not (CUIT.Length = 11 And Row("CUIT").ToString().Trim <> "00000000000") Then
+                If Not (CUIT.Length = 11 And CUIT <> "00000000000") Then
                     CUIT = ""
                 End If
 

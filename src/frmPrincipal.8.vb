@@ -827,7 +827,7 @@ Partial Public Class frmPrincipal
                     Next
 
                 Else
-                    Exit For
+                    Continue For
                 End If
             Next
 

@@ -35,7 +35,7 @@ CREATE TABLE clientes (id_cliente VARCHAR(10), id_Loc INT, id_categoria INT, CUI
 INSERT INTO clientes VALUES
   ('C101', 1, 1, '20-12345678-9', '12345678', '2020-05-10 10:30:00', '1980-02-29', 'MARIA', 'LOPEZ', 'SAN MARTIN 100', '4400001', '', '155000001', '', 'maria@example.com', ''),
   ('102', 2, 5, '123', '123456', NULL, NULL, 'JOSE', 'D''ALESSANDRO', 'CORDOBA 200', '', '', '', '', '', ''),
-  ('C103', 3, 2, '00000000000', 'S/N', '1890-01-01 00:00:00', '1890-06-01', 'ANA', 'RUIZ', 'MITRE 300', '4900002', '4900003', '', '', '', 'ana@example.com');
+  ('C103', 9, 2, '00000000000', 'S/N', '1890-01-01 00:00:00', '1890-06-01', 'ANA', 'RUIZ', 'MITRE 300', '4900002', '4900003', '', '', '', 'ana@example.com');
 
 CREATE TABLE Familias (id_familia INT PRIMARY KEY, familia VARCHAR(50));
 INSERT INTO Familias VALUES (1, 'ALMACEN'), (2, 'BEBIDAS'), (3, 'LIMPIEZA');

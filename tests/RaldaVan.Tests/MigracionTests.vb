@@ -74,6 +74,15 @@ Public Class MigracionTests
                      Filas("SELECT IdTransportista, NombreTransportista, IdLocalidadTransportista, IdCategoriaFiscalTransportista, CuitTransportista, Observacion FROM Transportistas ORDER BY IdTransportista"))
         Assert.Equal({"501|501|DISTRIBUIDORA ONEIL SA|2000|True", "502|502|MAYORISTA CENTRO SRL|2000|True"},
                      Filas("SELECT IdProveedor, CodigoProveedor, NombreProveedor, IdLocalidadProveedor, Activo FROM Proveedores ORDER BY IdProveedor"))
+        ' A supplier that the destination rejects stops the run, which then writes none of them.
+        DestinoInicial()
+        Ejecutar("ALTER TABLE Proveedores ADD CONSTRAINT prueba_rechazo CHECK (IdProveedor <> 502)")
+        Try
+            Assert.Contains("No se grabaron los registros.", Assert.ThrowsAny(Of Exception)(Sub() MigrarCon(Sub(f) Modulos(f, f.chbProveedores))).Message)
+        Finally
+            Ejecutar("ALTER TABLE Proveedores DROP CONSTRAINT prueba_rechazo")
+        End Try
+        Assert.Equal(0, CInt(Valor("SELECT COUNT(*) FROM Proveedores")))
     End Sub
 
     <Fact>
@@ -86,9 +95,19 @@ Public Class MigracionTests
         Assert.Equal("Sin Migrar", Valor("SELECT Direccion FROM Empleados WHERE TipoDocEmpleado = 'COD' AND NroDocEmpleado = 1"))
         Assert.Equal({"101|MARIA LOPEZ|2000|20123456789|DNI|12345678|2|2020-05-10 10:30|1980-02-29",
                       "102|JOSE D´ALESSANDRO|3000||NULL|NULL|1|1900-01-01 00:00|1900-01-01",
-                      "103|ANA RUIZ|2132||NULL|NULL|1|1900-01-01 00:00|1900-01-01"},
+                      "103|ANA RUIZ|3700||NULL|NULL|1|1900-01-01 00:00|1900-01-01"},
                      Leer("SELECT IdCliente, NombreCliente, IdLocalidad, Cuit, TipoDocCliente, NroDocCliente, IdCategoriaFiscal, FechaAlta, FechaNacimiento FROM Clientes ORDER BY IdCliente").Rows.Cast(Of DataRow).
                          Select(Function(r) String.Join("|", r(0), r(1), r(2), r(3), If(IsDBNull(r(4)), "NULL", r(4)), If(IsDBNull(r(5)), "NULL", r(5)), r(6), CDate(r(7)).ToString("yyyy-MM-dd HH:mm"), CDate(r(8)).ToString("yyyy-MM-dd"))))
+        ' With no street in the destination yet, the streets are numbered from 1.
+        DestinoInicial()
+        Ejecutar("DELETE FROM Calles")
+        Try
+            MigrarCon(Sub(f) Modulos(f, f.chbClientes))
+            Assert.Equal({"1|SAN MARTIN", "2|O'HIGGINS", "3|MITRE", "4|CORDOBA", "99999|POR MIGRACION"}, Filas("SELECT IdCalle, NombreCalle FROM Calles ORDER BY IdCalle"))
+        Finally
+            Ejecutar("DELETE FROM Calles")
+            Ejecutar("INSERT INTO Calles VALUES (1, 'SAN MARTIN', 2000), (2, 'BELGRANO', 2000)")
+        End Try
     End Sub
 
     <Fact>
@@ -131,6 +150,10 @@ Public Class MigracionTests
                 Ejecutar("UPDATE Clientes SET NombreCliente = 'CAMBIADO' WHERE IdCliente = 101")
                 Ejecutar("UPDATE ProductosSucursalesPrecios SET PrecioVenta = 1 WHERE IdProducto = '1001'")
                 Ejecutar("UPDATE Transportistas SET NombreTransportista = 'CAMBIADO' WHERE IdTransportista = 10")
+                ' The last sale is gone, while the earlier ones are still there.
+                For Each tabla As String In {"Ventas", "VentasImpuestos", "VentasProductos"}
+                    Ejecutar("DELETE FROM " & tabla & " WHERE NumeroComprobante = 103")
+                Next
                 Migrar(f)
             End Sub)
         Assert.Equal(primera, cuenta())
