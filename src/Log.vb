@@ -6,7 +6,7 @@ Imports System.Diagnostics
 Public Class Log
 
     ''' <summary>
-    ''' The "ALNEVEL" source on the local machine writes into the "Migrador" log.
+    ''' The "Migrador" source on the local machine writes into the "ALNEVEL" log.
     ''' </summary>
     Private Shared _log As New EventLog("ALNEVEL", _
                                         My.Computer.Name, _

@@ -539,7 +539,7 @@ Partial Class frmPrincipal
         'rdbProductosSoloTamaniosKG
         '
         Me.rdbProductosSoloTamaniosKG.AutoSize = True
-        Me.rdbProductosSoloTamaniosKG.Location = New System.Drawing.Point(295, 388)
+        Me.rdbProductosSoloTamaniosKG.Location = New System.Drawing.Point(335, 172)
         Me.rdbProductosSoloTamaniosKG.Name = "rdbProductosSoloTamaniosKG"
         Me.rdbProductosSoloTamaniosKG.Size = New System.Drawing.Size(110, 17)
         Me.rdbProductosSoloTamaniosKG.TabIndex = 16
@@ -549,7 +549,7 @@ Partial Class frmPrincipal
         'lblProductos
         '
         Me.lblProductos.AutoSize = True
-        Me.lblProductos.Location = New System.Drawing.Point(2, 438)
+        Me.lblProductos.Location = New System.Drawing.Point(2, 174)
         Me.lblProductos.Name = "lblProductos"
         Me.lblProductos.Size = New System.Drawing.Size(39, 13)
         Me.lblProductos.TabIndex = 15
@@ -558,7 +558,7 @@ Partial Class frmPrincipal
         'rdbProductos
         '
         Me.rdbProductos.AutoSize = True
-        Me.rdbProductos.Location = New System.Drawing.Point(179, 388)
+        Me.rdbProductos.Location = New System.Drawing.Point(219, 172)
         Me.rdbProductos.Name = "rdbProductos"
         Me.rdbProductos.Size = New System.Drawing.Size(97, 17)
         Me.rdbProductos.TabIndex = 13
@@ -569,7 +569,7 @@ Partial Class frmPrincipal
         '
         Me.rdbProductosYRelacionados.AutoSize = True
         Me.rdbProductosYRelacionados.Checked = True
-        Me.rdbProductosYRelacionados.Location = New System.Drawing.Point(5, 388)
+        Me.rdbProductosYRelacionados.Location = New System.Drawing.Point(45, 172)
         Me.rdbProductosYRelacionados.Name = "rdbProductosYRelacionados"
         Me.rdbProductosYRelacionados.Size = New System.Drawing.Size(150, 17)
         Me.rdbProductosYRelacionados.TabIndex = 14
@@ -612,7 +612,7 @@ Partial Class frmPrincipal
         Me.dgvProductos.Location = New System.Drawing.Point(3, 3)
         Me.dgvProductos.Name = "dgvProductos"
         Me.dgvProductos.ReadOnly = True
-        Me.dgvProductos.Size = New System.Drawing.Size(820, 267)
+        Me.dgvProductos.Size = New System.Drawing.Size(820, 165)
         Me.dgvProductos.TabIndex = 3
         '
         'tbpClientes
