@@ -54,7 +54,7 @@ Partial Public Class frmPrincipal
     ''' before the first assignment.
     ''' </summary>
     Private puntos As String = String.Empty
-    Private chbCambioMasivo As Boolean = False
+    Private cambioMasivo As Boolean = False
 
     ''' <summary>
     ''' InitializeComponent must run first because the controls declared above are Nothing until it

@@ -173,7 +173,7 @@ Partial Public Class frmPrincipal
 
         ' While this flag is set, the children's handler ignores their own changes, so the master
         ' does not turn Indeterminate during the bulk update.
-        Me.chbCambioMasivo = True
+        Me.cambioMasivo = True
 
         Me.chbRubros.Checked = Me.chbVarias.Checked
         Me.chbMarcas.Checked = Me.chbVarias.Checked
@@ -183,7 +183,7 @@ Partial Public Class frmPrincipal
         Me.chbProveedores.Checked = Me.chbVarias.Checked
         Me.chbClientes.Checked = Me.chbVarias.Checked
         Me.chbProductos.Checked = Me.chbVarias.Checked
-        Me.chbCambioMasivo = False
+        Me.cambioMasivo = False
     End Sub
 
     ''' <summary>
@@ -192,7 +192,7 @@ Partial Public Class frmPrincipal
     ''' </summary>
     Private Sub chbClientes_CheckedChanged(sender As Object, e As EventArgs) Handles chbProveedores.CheckedChanged, chbProductos.CheckedChanged, chbRubros.CheckedChanged, chbMarcas.CheckedChanged, chbEmpleados.CheckedChanged, chbTransportistas.CheckedChanged, _
             chbUsuarios.CheckedChanged, chbClientes.CheckedChanged
-        If Me.chbCambioMasivo Then Exit Sub
+        If Me.cambioMasivo Then Exit Sub
         Me.chbVarias.CheckState = CheckState.Indeterminate
     End Sub
 

@@ -663,8 +663,8 @@ Partial Public Class frmPrincipal
         Return False
 
     End Function
-    Private Function ExisteSubRubro(idSubRubo As Integer) As Boolean
-        If _sql.GetDataTable(String.Format("SELECT IdSubRubro FROM SubRubros where IdSubRubro = {0}", idSubRubo)).Rows.Count > 0 Then
+    Private Function ExisteSubRubro(idSubRubro As Integer) As Boolean
+        If _sql.GetDataTable(String.Format("SELECT IdSubRubro FROM SubRubros where IdSubRubro = {0}", idSubRubro)).Rows.Count > 0 Then
             Return True
         End If
 

@@ -94,11 +94,11 @@ Partial Public Class frmPrincipal
                         ByVal Largo As Decimal, _
                         ByVal descRecProducto As Decimal)
 
-        Dim sqlUpdate As New StringBuilder
+        Dim sqlInsert As New StringBuilder
 
         ' The AppendLine calls further down only add line breaks between values. The separating
         ' commas are always part of the appended text itself.
-        With sqlUpdate
+        With sqlInsert
             .Length = 0
             .Append("INSERT INTO Productos (")
             .Append("   IdProducto")
@@ -413,7 +413,7 @@ Partial Public Class frmPrincipal
             .Append(") ")
         End With
 
-        Return sqlUpdate.ToString
+        Return sqlInsert.ToString
     End Function
 
     ''' <summary>
