@@ -96,11 +96,11 @@ Partial Public Class frmPrincipal
             _sql.RollbackTran()
             ' The report joins the exception, any inner exception, the _stb text and every
             ' collected insert, one per line separated by carriage returns (char 13).
-            strError = "!!! ERROR - PROCESO CANCELADO !!! - " & ex.Message & " |||| " & Convert.ToChar(13)
+            strError = "!!! ERROR - PROCESO CANCELADO !!! - " & ex.Message & " |||| " & vbCr
             If ex.InnerException IsNot Nothing Then strError &= " " & ex.InnerException.Message & " "
             strError &= _stb.ToString
             For Each strInsert In inserts
-                strError &= strInsert & Convert.ToChar(13)
+                strError &= strInsert & vbCr
             Next
             MessageBox.Show(strError, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
@@ -136,7 +136,7 @@ Partial Public Class frmPrincipal
             _mys.OpenConection()
             ' The test succeeds only if the Localidades table can be read, not just if the
             ' connection opens.
-            Dim dt As DataTable = _mys.GetDataTable("SELECT * FROM Localidades")
+            _mys.GetDataTable("SELECT * FROM Localidades")
             Me.Cursor = Cursors.Default
             MessageBox.Show("Test exitosa!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
@@ -154,7 +154,7 @@ Partial Public Class frmPrincipal
 
             _sql = New SQLServer(Me.GetCadenaDestino)
             _sql.OpenConection()
-            Dim dt As DataTable = _sql.GetDataTable("SELECT * FROM Localidades")
+            _sql.GetDataTable("SELECT * FROM Localidades")
             Me.Cursor = Cursors.Default
             MessageBox.Show("Test exitosa!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception

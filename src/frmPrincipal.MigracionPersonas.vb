@@ -3,12 +3,6 @@ Imports System.Text
 Partial Public Class frmPrincipal
     Inherits System.Windows.Forms.Form
 
-    ' << Conexion con el server SQLServer & MySQL
-
-    ' << Se usa para la sentencia SQL
-
-    ' << Cantidad de registros...
-
     Public Sub MigrarTablaCalles(ByRef TablaActual As Long)
 
         IndicadorMigracionSQLServer(TablaActual)

@@ -57,7 +57,7 @@ Partial Public Class frmPrincipal
 
         Return idCalle
     End Function
-#End Region 'Ok
+#End Region
 
 #Region "Migraciones"
     ''' <summary>
@@ -285,7 +285,7 @@ Partial Public Class frmPrincipal
             End If
 
             ' Carriage returns are removed from the notes before trimming.
-            observacion = dr("Observaciones").ToString.Replace(Convert.ToChar(13), "").Trim
+            observacion = dr("Observaciones").ToString.Replace(vbCr, "").Trim
 
             Me.SetRegistros()
 
@@ -904,6 +904,6 @@ Partial Public Class frmPrincipal
 
     End Sub
 
-#End Region 'Ok
+#End Region
 
 End Class
